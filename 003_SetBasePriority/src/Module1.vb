@@ -179,7 +179,7 @@ Module Module1
 
         Do
 
-            For Each Process In Process.GetProcesses
+            For Each Process As Process In Process.GetProcesses
 
                 Try
 
