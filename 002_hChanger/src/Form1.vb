@@ -212,7 +212,7 @@ Public Class Form1
         ' Stopped while resizing so a slow layout does not overlap the next tick.
         SpotMe.Stop()
         ' A normal window is left alone, and the timer is not restarted.
-        If Settings.MonitorNumber = -1 AndAlso Settings.LocAndSize.Equals(Rectangle.Empty) Then
+        If Settings.MonitorNumber = -1 AndAlso Not Settings.LocAndSize.IsSet() Then
             ' Do not simulate a F11.
         Else
             ' Moves the cursor far outside the displayed pages.
