@@ -146,10 +146,6 @@ Public Class Form1
 		' One of the two loops always runs exactly once, so each call yields one output line.
 		For BitmapX As Integer = BitmapXStart To BitmapXEnd Step BitmapXStep
 			For BitmapY As Integer = BitmapYStart To BitmapYEnd Step BitmapYStep
-				' GetBrightness is 0.0-1.0, so Threshold must use the same scale. Pixels darker
-				' than it set a bit and print black.
-				If BM.GetPixel(BitmapX, BitmapY).GetBrightness < Threshold Then Accumulator = Accumulator Or CByte(1)
-
 				If iPos = 8 Then
 					' When and output byte is completed append it as string<00>....<FF>
 					Sb.Append(Hex(Accumulator).PadLeft(2, "0"c))
@@ -159,6 +155,10 @@ Public Class Form1
 
 				Accumulator = CByte(Accumulator << 1)
 				iPos += CByte(1)
+
+				' GetBrightness is 0.0-1.0, so Threshold must use the same scale. Pixels darker
+				' than it set the lowest bit, just made free by the shift, and print black.
+				If BM.GetPixel(BitmapX, BitmapY).GetBrightness < Threshold Then Accumulator = Accumulator Or CByte(1)
 			Next
 		Next
 
