@@ -653,7 +653,7 @@ Public Class Form1
 				SW.Write($"DNS entries count: ")
 				SW.WriteLine($"{DNSCache.Count:N0}")
 				SW.WriteLine()
-				For Each cache In DNSCache
+				For Each cache As KeyValuePair(Of IPAddress, String) In DNSCache
 					SW.Write(cache.Key.ToString)
 					SW.Write($"{vbTab}")
 					SW.WriteLine(cache.Value)
@@ -673,7 +673,7 @@ Public Class Form1
 		If MsgBox($"Really?", MsgBoxStyle.YesNo, $"Clearing cache will slow down next runs.") = MsgBoxResult.Yes Then
 			If MsgBox($"Only clear unresolved?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
 				Dim LeaveResolved As New Dictionary(Of IPAddress, String)
-				For Each cache In DNSCache
+				For Each cache As KeyValuePair(Of IPAddress, String) In DNSCache
 					' "-" is the marker stored by ReverseDNSLookup for a failed lookup.
 					If cache.Value = $"-" Then Continue For ' Forget those unresolved.
 					LeaveResolved.Add(cache.Key, cache.Value) ' Keep resolved.
