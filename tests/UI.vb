@@ -50,14 +50,22 @@ Public Module UI
         If Failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(Failure).Throw()
     End Sub
 
+    Private ReadOnly Seen As New Dictionary(Of Form, Date)
+
+    Private Function FirstSeen(F As Form) As Date
+        If Not Seen.ContainsKey(F) Then Seen(F) = Date.Now
+        Return Seen(F)
+    End Function
+
     Private Sub AnswerDialogs(sender As Object, e As EventArgs)
         For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
             If Not F.Modal OrElse F.IsDisposed Then Continue For
             If F.GetType.Name = "MessageBoxForm" Then
                 Messages.Add(F.Text & ": " & CStr(F.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F)))
                 F.DialogResult = If(Answers.Count > 0, Answers.Dequeue, DialogResult.OK)
-            Else
-                Dim Box = AllControls(F).OfType(Of ComboBox).FirstOrDefault
+            ElseIf Date.Now - FirstSeen(F) > TimeSpan.FromMilliseconds(500) Then
+                ' A file dialog still filling its views hangs when answered at once.
+                Dim Box = AllControls(F).OfType(Of ComboBox).FirstOrDefault(Function(C) C.DropDownStyle = ComboBoxStyle.DropDown)
                 If Box IsNot Nothing AndAlso FileName.Length > 0 Then Box.Text = FileName
                 Dim OK = AllControls(F).OfType(Of Button).FirstOrDefault(Function(B) {"OK", "Open", "Save"}.Contains(B.Text.Replace("&", "")))
                 If OK IsNot Nothing Then OK.PerformClick() Else F.DialogResult = DialogResult.OK
