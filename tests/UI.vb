@@ -3,9 +3,9 @@ Imports System.Reflection
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Runs test code as a program's UI thread would, under Xvfb, and answers the modal windows that
-''' the programs open: message boxes are recorded in Messages and answered from Answers (OK when
-''' empty); a file dialog gets FileName typed in; any other dialog gets its OK.
+''' Runs test code on one UI thread, as a program's events run, under Xvfb, and answers the modal
+''' windows that the programs open: message boxes are recorded in Messages and answered from
+''' Answers (OK when empty); a file dialog gets FileName typed in; any other dialog gets its OK.
 ''' </summary>
 Public Module UI
 
@@ -14,43 +14,53 @@ Public Module UI
     Public FileName As String = String.Empty
     Public ReadOnly Temp As String = IO.Path.Combine(IO.Path.GetTempPath, "vbtools-tests-" & Process.GetCurrentProcess.Id)
 
+    Private ReadOnly Work As New Concurrent.BlockingCollection(Of Action)
+    Private ReadOnly Seen As New Dictionary(Of Form, Date)
+
     Sub New()
         ' The programs keep their files under ApplicationData; the event log goes to files.
         IO.Directory.CreateDirectory(Temp)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", IO.Path.Combine(Temp, "config"))
         Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & IO.Path.Combine(Temp, "eventlog"))
-    End Sub
-
-    ''' <summary>
-    ''' Runs Action on a new STA thread, so default form instances are fresh for each test.
-    ''' </summary>
-    Public Sub Run(Action As Action)
-        Dim Failure As Exception = Nothing
+        ' One thread for all windows: Mono's timers tick in Application.DoEvents only on the
+        ' first thread that shows windows.
         Dim Worker As New Threading.Thread(
             Sub()
                 Dim Answerer As New Timer With {.Interval = 50}
                 AddHandler Answerer.Tick, AddressOf AnswerDialogs
                 Answerer.Start()
+                For Each Job In Work.GetConsumingEnumerable
+                    Job()
+                Next
+            End Sub) With {.IsBackground = True}
+        Worker.SetApartmentState(Threading.ApartmentState.STA)
+        Worker.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Runs Action on the UI thread; the windows it leaves open are closed afterwards.
+    ''' </summary>
+    Public Sub Run(Action As Action)
+        Messages.Clear()
+        Answers.Clear()
+        Dim Failure As Exception = Nothing
+        Dim Done As New Threading.ManualResetEventSlim
+        Work.Add(
+            Sub()
                 Try
                     Action()
                 Catch ex As Exception
                     Failure = ex
                 Finally
-                    Answerer.Dispose()
                     For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
                         F.Dispose()
                     Next
+                    Done.Set()
                 End Try
             End Sub)
-        Worker.SetApartmentState(Threading.ApartmentState.STA)
-        Messages.Clear()
-        Answers.Clear()
-        Worker.Start()
-        If Not Worker.Join(180000) Then Throw New TimeoutException("UI thread did not finish.")
+        If Not Done.Wait(180000) Then Throw New TimeoutException("UI thread did not finish.")
         If Failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(Failure).Throw()
     End Sub
-
-    Private ReadOnly Seen As New Dictionary(Of Form, Date)
 
     Private Function FirstSeen(F As Form) As Date
         If Not Seen.ContainsKey(F) Then Seen(F) = Date.Now

@@ -14,15 +14,16 @@ Public Class hViews
     ''' <summary>
     ''' One row per item, one column per public field (Fields) and property (Properties) of the
     ''' item, less the ignored names, in Details view. Header adds the columns when the view has
-    ''' none yet. The Tag of
-    ''' each row holds the value of the member TagName. DoEvents runs every DoEventsMilliseconds,
-    ''' and a DoStop turned True ends the filling. MaxItems 0 means all.
+    ''' none yet. The Tag of each row holds the value of the member TagName. DoEvents runs every
+    ''' DoEventsMilliseconds, and a DoStop turned True ends the filling. MaxItems 0 means all.
     ''' </summary>
     Public Shared Sub AddToLV(ListView As ListView, Items As IEnumerable, Header As Boolean, Fields As Boolean, IgnoreFields() As String, Properties As Boolean, IgnoreProperties() As String, TagName As String, DoEventsMilliseconds As Integer, ByRef DoStop As Boolean, MaxItems As Integer)
         ListView.View = View.Details
-        Dim Count As Integer = 0
+        ' The rows are added at the end in one go: a ListView that paints between single adds, as
+        ' DoEvents lets it, fails under Mono.
+        Dim Rows As New List(Of ListViewItem)
         For Each Item As Object In Items
-            If DoStop OrElse (MaxItems > 0 AndAlso Count >= MaxItems) Then Exit For
+            If DoStop OrElse (MaxItems > 0 AndAlso Rows.Count >= MaxItems) Then Exit For
 
             Dim Members As New List(Of hReflection.NameValueClass)
             If Fields Then Members.AddRange(hReflection.GetPublicFields(Item, IgnoreFields))
@@ -36,11 +37,11 @@ Public Class hViews
 
             Dim Row As New ListViewItem(Members.Select(Function(Member) If(Member.Value Is Nothing, String.Empty, Member.Value.ToString)).ToArray)
             If TagName.Length > 0 Then Row.Tag = hReflection.GetPublicFieldOrPropertyValue(Item, TagName)
-            ListView.Items.Add(Row)
+            Rows.Add(Row)
 
-            Count += 1
             hForms.DoEvents(False, DoEventsMilliseconds)
         Next
+        ListView.Items.AddRange(Rows.ToArray)
     End Sub
 
     ''' <summary>
