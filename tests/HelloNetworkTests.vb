@@ -1,4 +1,5 @@
 Imports HelloNetwork
+Imports Tests.BlinkNICTests
 
 Public Class HelloNetworkTests
 
@@ -216,13 +217,6 @@ Public Class HelloNetworkTests
         Assert.Equal("HelloWorld", hString.GetCamelCase(" hello  world "))
         Assert.Equal("a, b", hString.AddSpaceAfter("a,b", {","}))
     End Sub
-
-    <Flags>
-    Public Enum Shades
-        Light = 1
-        Dark = 2
-        Glossy = 4
-    End Enum
 
     <Fact>
     Public Sub EnumsStepNameAndSplitFlags()
