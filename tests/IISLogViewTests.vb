@@ -214,21 +214,15 @@ Public Class IISLogViewTests
                 Assert.Equal({2, 3, 4, 5, 6}, F.ResultUI.Items.Cast(Of ListViewItem).Select(Function(Row) CInt(Row.Tag)))
                 Assert.True(F.ResultUI.Columns(14).Width > 150)
 
-                F.ResultUI.Items(1).Selected = True
-                Assert.Contains("Status: 404, StatusSub: 3 - MIME type restriction - ", F.StatusUI.Text)
-                Assert.EndsWith("WinStatus: " & New ComponentModel.Win32Exception(50).Message, F.StatusUI.Text)
-                F.ResultUI.Items(1).Selected = False
-                F.ResultUI.Items(2).Selected = True
-                Assert.Contains("Status: 401, StatusSub: 1 - Logon failed - ", F.StatusUI.Text)
-                F.ResultUI.Items(2).Selected = False
-                F.ResultUI.Items(3).Selected = True
-                Assert.Contains("Status: 500, StatusSub: 19 - Configuration data is invalid - ", F.StatusUI.Text)
-                F.ResultUI.Items(3).Selected = False
-                F.ResultUI.Items(0).Selected = True
-                Assert.Contains("Status: 200, StatusSub: 0 - OK - The request succeeded.", F.StatusUI.Text)
-                F.ResultUI.Items(0).Selected = False
-                F.ResultUI.Items(4).Selected = True
-                Assert.Contains("Status: 999, StatusSub: 0 - Unknown Status. - ", F.StatusUI.Text)
+                ' Exact substatus from the IIS list, else the general list, else unknown.
+                For Each Expected In {(1, "Status: 404, StatusSub: 3 - MIME type restriction - "), (2, "Status: 401, StatusSub: 1 - Logon failed - "),
+                                      (3, "Status: 500, StatusSub: 19 - Configuration data is invalid - "), (0, "Status: 200, StatusSub: 0 - OK - The request succeeded."),
+                                      (4, "Status: 999, StatusSub: 0 - Unknown Status. - ")}
+                    F.ResultUI.SelectedItems.Clear()
+                    F.ResultUI.Items(Expected.Item1).Selected = True
+                    Assert.Contains(Expected.Item2, F.StatusUI.Text)
+                    If Expected.Item1 = 1 Then Assert.EndsWith("WinStatus: " & New ComponentModel.Win32Exception(50).Message, F.StatusUI.Text)
+                Next
             End Sub)
     End Sub
 
