@@ -109,7 +109,7 @@ Public Class hChangerTests
 
     <Theory>
     <InlineData(-1, 0, FormBorderStyle.Sizable)>
-    <InlineData(-1, 300, FormBorderStyle.None)>
+    <InlineData(-1, 800, FormBorderStyle.None)>
     <InlineData(0, 0, FormBorderStyle.None)>
     <InlineData(1, 0, FormBorderStyle.None)>
     <InlineData(5, 0, FormBorderStyle.Sizable)>
@@ -126,7 +126,7 @@ Public Class hChangerTests
                         Assert.Equal(F.MinimumSize, F.Size)
                     Case Monitor = -1
                         Assert.True(F.TopMost)
-                        Assert.Equal(New Rectangle(10, 20, 300, 150), F.Bounds)
+                        Assert.Equal(New Rectangle(10, 20, 800, 400), F.Bounds)
                     Case Monitor = 5
                         Assert.Equal(Screen.PrimaryScreen.WorkingArea, F.Bounds)
                     Case Else
