@@ -11,6 +11,8 @@ project=$( (ls */src/"$name".vbproj */example/"$name".vbproj 2>/dev/null || true
 dotnet build "$project" -nologo -v q >/dev/null
 dir=$(dirname "$project")/bin/Debug/net48
 exe=$dir/$name.exe
+# Windows always has a Desktop, where Img2ZPL saves by default; a new Linux user may have none.
+mkdir -p "$HOME/Desktop"
 # The programs build paths with "\"; hChanger logs to the event log, kept as files here.
 export MONO_IOMAP=all
 export MONO_EVENTLOG_TYPE=${MONO_EVENTLOG_TYPE:-local:$HOME/.local/share/eventlog}

@@ -226,7 +226,9 @@ Public Class Img2ZPLTests
                 F.BT_Run.PerformClick()
                 Assert.True(IO.File.Exists(IO.Path.Combine(Output, "ONE.GRF")))
                 Assert.False(IO.File.Exists(IO.Path.Combine(Output, "TWO.GRF")))
+                Assert.DoesNotContain("files converted OK", F.TB_Results.Text)
                 Assert.True(F.BT_Run.Enabled)
+                Assert.True(F.CB_VerifyPrint.Enabled)
             End Sub)
     End Sub
 

@@ -365,7 +365,7 @@ Public Class Form1
 				' DoStop between files.
 				Application.DoEvents()
 				Me.Refresh()
-				If DoStop = True Then Exit For
+				If DoStop = True Then Continue For
 			Next name
 			' FOR EACH
 		Else
