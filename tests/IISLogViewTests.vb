@@ -109,6 +109,8 @@ Public Class IISLogViewTests
     <Fact>
     Public Sub LoadingReadsIISAndApacheLogsAndListsParseErrors()
         Dim IIS = IISFolder()
+        ' Select folder reads the folder's own files, not those of its subfolders.
+        WriteLog(IO.Path.Combine("iis", "sub"), "u_ex3.log", "#Fields: date time c-ip sc-status", $"{Day2} 12:00:00 127.0.0.1 200")
         Dim Broken = WriteLog("broken", "broken.log",
                               "#Fields: date time c-ip cs-method cs-uri-stem sc-status",
                               $"{Day2} 12:00:00 127.0.0.1 GET /ok 200",
@@ -182,6 +184,12 @@ Public Class IISLogViewTests
                 CallPrivate(F, "OnKeyDown", New KeyEventArgs(Keys.F5))
                 Assert.Equal({"192.0.2.7", "198.51.100.9", "203.0.113.4"}, Column(F, "C_IP"))
 
+                ' Terms typed with the caret still in the box count at F5.
+                F.SearchTermsUI.Focus()
+                F.SearchTermsUI.Text = "Status 401"
+                CallPrivate(F, "OnKeyDown", New KeyEventArgs(Keys.F5))
+                Assert.Equal({"401"}, Column(F, "Status"))
+
                 SetTerms(F, "'Status 404", "UserAgent ""Mozilla/5.0 (X11""")
                 Assert.Equal("'Status 404" & vbCrLf & "UserAgent ""Mozilla/5.0 (X11""", F.SearchTermsUI.Text)
                 F.ReFilterUI.PerformClick()
@@ -191,6 +199,12 @@ Public Class IISLogViewTests
                 SetTerms(F)
                 F.ReFilterUI.PerformClick()
                 Assert.Equal({"500", "999"}, Column(F, "Status"))
+
+                ' Nothing to list: the header stays, with no row to click.
+                SetTerms(F, "Status 302")
+                F.ReFilterUI.PerformClick()
+                Assert.Equal(22, F.ResultUI.Columns.Count)
+                Assert.Empty(F.ResultUI.Items)
 
                 ' A bad term is reported and no load starts.
                 SetTerms(F, "Bogus 1", "Status")

@@ -48,6 +48,8 @@ Public Class hForms
             If Recursive AndAlso KeepEnabled.Any(Function(Name) C.Controls.Find(Name, True).Length > 0) Then
                 SetEnabled(C.Controls, Enabled, KeepEnabled, Recursive)
             Else
+                ' As WinForms does on Windows: the focus moves on first, so the control's LostFocus fires.
+                If Not Enabled AndAlso C.ContainsFocus Then C.FindForm.SelectNextControl(C, True, True, True, True)
                 C.Enabled = Enabled
             End If
         Next

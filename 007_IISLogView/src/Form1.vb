@@ -318,9 +318,8 @@ Public Class Form1
 
 	Private Sub FillEntriesFromFolder()
 		Try
-			' AllDirectories also reads files in subfolders, and *.* takes every file whatever its
-			' name.
-			FillEntriesFromFiles(New DirectoryInfo(My.Settings.SourceFolder).GetFiles("*.*", SearchOption.AllDirectories))
+			' TopDirectoryOnly leaves subfolders out, and *.* takes every file whatever its name.
+			FillEntriesFromFiles(New DirectoryInfo(My.Settings.SourceFolder).GetFiles("*.*", SearchOption.TopDirectoryOnly))
 
 		Catch ex As Exception
 			MsgBox($"Error getting files.{vbCrLf}{ex}", MsgBoxStyle.Critical)
@@ -490,7 +489,7 @@ Public Class Form1
 			MsgBox($"Error filling ResultUI{vbCrLf}{Ex}", MsgBoxStyle.Critical)
 		End Try
 
-		If Placeholder Then EntriesToFill.Clear() ' The header placeholder is no entry.
+		If Placeholder Then EntriesToFill.Clear() : ResultUI.Items.Clear() ' The header placeholder is no entry, nor a row.
 
 		If Filtered Then Speech.Speak($"Too many entries, only newest {EntriesToFill.Count} shown.")
 	End Sub
