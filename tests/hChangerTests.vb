@@ -111,6 +111,7 @@ Public Class hChangerTests
     <InlineData(-1, 0, FormBorderStyle.Sizable)>
     <InlineData(-1, 800, FormBorderStyle.None)>
     <InlineData(0, 0, FormBorderStyle.None)>
+    <InlineData(0, 800, FormBorderStyle.None)>
     <InlineData(1, 0, FormBorderStyle.None)>
     <InlineData(5, 0, FormBorderStyle.Sizable)>
     Public Sub WindowPlacementFollowsMonitorNumberAndLocAndSize(Monitor As Integer, Width As Integer, Border As FormBorderStyle)
@@ -124,7 +125,7 @@ Public Class hChangerTests
                     Case Monitor = -1 AndAlso Width = 0
                         Assert.False(F.TopMost)
                         Assert.Equal(F.MinimumSize, F.Size)
-                    Case Monitor = -1
+                    Case Width > 0
                         Assert.True(F.TopMost)
                         Assert.Equal(New Rectangle(10, 20, 800, 400), F.Bounds)
                     Case Monitor = 5

@@ -221,8 +221,8 @@ Public Class Form1
             WindowState = FormWindowState.Normal
             FormBorderStyle = FormBorderStyle.None
             Try
-                If Settings.MonitorNumber = 0 Then
-                    ' monitor=0 spreads across ALL monitors.
+                If Settings.MonitorNumber = 0 AndAlso Not Settings.LocAndSize.IsSet() Then
+                    ' monitor=0 spreads across ALL monitors, unless LocAndSize is set.
                     Dim Left As Integer = &H10001
                     Dim Top As Integer = &H10001
                     Dim Bottom As Integer = -&H10001
