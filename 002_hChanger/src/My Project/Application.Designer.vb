@@ -4,8 +4,9 @@ Option Explicit On
 Namespace My
 
     ''' <summary>
-    ''' The VB application framework starts the program with Form1, which is then the default
-    ''' instance that Form1.SettingsFile and Form1.Log reach.
+    ''' The VB application framework starts the program with its own Form1, which is then the
+    ''' default instance that the program's shared code reaches; My.Settings is saved on exit.
+    ''' hChanger, Img2ZPL and IISLogView share this file.
     ''' </summary>
     Partial Friend Class MyApplication
 
@@ -20,7 +21,7 @@ Namespace My
 
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()>
         Protected Overrides Sub OnCreateMainForm()
-            Me.MainForm = Global.hChanger.Form1
+            Me.MainForm = Form1
         End Sub
 
     End Class
