@@ -55,7 +55,9 @@ Public Class hIcons
     Public Shared Function GetIconFromFile(PathName As String, DefaultIcon As Byte(), ByRef Errors As List(Of String)) As Bitmap
         Try
             If PathName.Length > 0 Then
-                Return Icon.ExtractAssociatedIcon(PathName).ToBitmap
+                Using Ico As Icon = Icon.ExtractAssociatedIcon(PathName)
+                    Return Ico.ToBitmap
+                End Using
             Else
                 ' An empty path is sent into the catch so that every failure takes the same
                 ' fallback route.
@@ -64,8 +66,9 @@ Public Class hIcons
         Catch EX As Exception
             If Not Errors Is Nothing Then Errors.Add(EX.Message)
             If Not DefaultIcon Is Nothing Then
-                Using str As New MemoryStream(DefaultIcon)
-                    Return CType(Image.FromStream(str), Bitmap)
+                ' A copy, as an image read from a stream needs that stream open for its life.
+                Using str As New MemoryStream(DefaultIcon), Img As Image = Image.FromStream(str)
+                    Return New Bitmap(Img)
                 End Using
             Else
                 ' With no default bytes, a 32x32 placeholder is drawn.
@@ -75,9 +78,9 @@ Public Class hIcons
     End Function
     Public Shared Function GetDefault(Width As Integer, Height As Integer) As Bitmap
         Dim nIm As Bitmap = New Bitmap(Width, Height)
-        Using gr As Graphics = Graphics.FromImage(nIm)
+        Using gr As Graphics = Graphics.FromImage(nIm), Fnt As New Font("Comic", 9, FontStyle.Bold)
             gr.Clear(Color.Blue)
-            gr.DrawString("?", New Font("Comic", 9, FontStyle.Bold), Brushes.White, New RectangleF(0, 0, nIm.Width, nIm.Height))
+            gr.DrawString("?", Fnt, Brushes.White, New RectangleF(0, 0, nIm.Width, nIm.Height))
             Return nIm
         End Using
     End Function
