@@ -288,7 +288,7 @@ Public Class SettingsRWClass
             ' It is not a single variable, so it is a list.
             AddToList(Settings, PropertyName, PropertyValue)
             Exit Sub
-        ElseIf IsListOrArray(SingleFI.GetValue(Settings).GetType()) Then
+        ElseIf IsListOrArray(SingleFI.PropertyType) Then
             AddToList(Settings, PropertyName, PropertyValue)
             Exit Sub
         End If
@@ -296,7 +296,7 @@ Public Class SettingsRWClass
         ' Only Boolean properties accept a bare name. A bare name of any other type falls through
         ' and sets Nothing.
         If PropertyValue Is Nothing AndAlso
-           SingleFI.GetValue(Settings).GetType() Is GetType(Boolean) Then
+           SingleFI.PropertyType Is GetType(Boolean) Then
             'boolean is here assumed to be true if simply occuring in settings.
             SingleFI.SetValue(Settings, True)
             Exit Sub
