@@ -112,6 +112,8 @@ Public Class HelloNetworkTests
         Assert.False(Back.RanToday)
         Back.RanToday = True
         Assert.True(Back.RanToday)
+        Back.RanToday = False
+        Assert.False(Back.RanToday)
     End Sub
 
     <Fact>
@@ -129,6 +131,8 @@ Public Class HelloNetworkTests
     Public Sub StringEncodings()
         Assert.Equal("äb", hString.StringFromBase64(hString.StringToBase64("äb")))
         Assert.Equal("a%20b%2F%E9", hString.PercentEncode("a b/é"))
+        Assert.Equal("%u20AC%uD83D%uDE00", hString.PercentEncode("€😀"))
+        Assert.Equal("é€😀", hString.DecodePercentEncoding("%E9%u20AC%uD83D%uDE00"))
         Assert.Equal("a b/", hString.DecodePercentEncoding("a%20b%2F"))
         Assert.Equal("a%4", hString.DecodePercentEncoding("a%4"))
         Assert.Equal("A%25%0A", hString.ByteToPercentEncoding({65, 37, 10}))
@@ -137,6 +141,7 @@ Public Class HelloNetworkTests
         Assert.Equal(New Byte() {&HAF, 1}, hString.HexStringToBytes("AF-01x"))
         Assert.Equal(New Byte() {&HAB}, hString.HexStringToBytes("ABC"))
         Assert.Equal("<a & ""b"">", hString.DecodeXMLEntityReferences("&lt;a &amp; &quot;b&quot;&gt;"))
+        Assert.Equal("&lt;b&gt;", hString.DecodeXMLEntityReferences("&amp;lt;b&amp;gt;"))
     End Sub
 
     <Fact>
@@ -218,6 +223,14 @@ Public Class HelloNetworkTests
         Assert.Equal("a, b", hString.AddSpaceAfter("a,b", {","}))
     End Sub
 
+    <Flags>
+    Public Enum Sides
+        None = 0
+        Left = 1
+        Right = 2
+        Top = 4
+    End Enum
+
     <Fact>
     Public Sub EnumsStepNameAndSplitFlags()
         Assert.Equal(Shades.Light, hEnums.GetNextEnum(GetType(Shades), Shades.Glossy))
@@ -228,6 +241,9 @@ Public Class HelloNetworkTests
         Assert.Equal("Light Glossy", hEnums.GetValueNames(GetType(Shades), 13))
         Assert.Equal("Dark", hEnums.GetValueNames(GetType(Shades), 2))
         Assert.Equal("", hEnums.GetValueNames(GetType(Shades), 0))
+        ' A zero member is not part of any combination.
+        Assert.Equal("Left Top", hEnums.GetValueNames(GetType(Sides), 5))
+        Assert.Equal("Left Top", IISLogView.hEnums.GetValueNames(GetType(Sides), 5))
     End Sub
 
 End Class

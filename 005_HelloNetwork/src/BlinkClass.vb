@@ -270,7 +270,7 @@ Public Class BlinkClass
             Me.MessageShort = MessageShort.Trim
             Me.MessageLong = MessageLong.Trim
 
-            If Not MessageLong = "" Then
+            If Not Me.MessageLong = "" Then
                 ' MessageAll puts the long text on its own line under the short one, and it is
                 ' what the text box, MsgBox and history show.
                 Me.MessageAll = Me.MessageShort & vbNewLine & Me.MessageLong

@@ -274,12 +274,12 @@ Public Class hDateAndTime
         <Xml.Serialization.XmlIgnore>
         Public Property RanToday As Boolean
             Get
-                ' True only on the same local date as the last assignment, and turns False after
-                ' local midnight.
+                ' True only on the same local date as the last assignment of True, and turns False
+                ' after local midnight or on an assignment of False.
                 Return hLastDate.Equals(DateTime.Today)
             End Get
             Set(value As Boolean)
-                hLastDate = DateTime.Today
+                hLastDate = If(value, DateTime.Today, New DateTime)
             End Set
         End Property
 

@@ -75,8 +75,8 @@ Public Class hEnums
         Dim builder As New Text.StringBuilder(128)
         For Each number As Integer In [Enum].GetValues(EnumType)
             ' Composite members also match, and bits that no member covers are dropped. With A=1,
-            ' B=2, C=4, the value 13 gives "A C".
-            If (BitField And number) = number Then
+            ' B=2, C=4, the value 13 gives "A C". A zero member would match every value.
+            If number <> 0 AndAlso (BitField And number) = number Then
                 builder.Append([Enum].GetName(EnumType, number))
                 builder.Append(" ")
             End If

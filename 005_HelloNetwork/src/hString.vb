@@ -667,10 +667,9 @@ Public Class hString
 			ElseIf C >= "A"c AndAlso C <= "Z"c Then
 				U.Append(C)
 			Else
-				' Hex digits are padded to two, but chars above &HFF produce more (e.g. "€" gives
-				' %20AC), while DecodePercentEncoding reads exactly two digits. A surrogate half
-				' on its own makes ConvertToUtf32 throw.
-				U.Append(HexMark) : U.Append(Hex(Char.ConvertToUtf32(CStr(C), 0)).PadLeft(2, "0"c))
+				' Hex digits are padded to two; a char above &HFF, each half of a surrogate pair
+				' too, takes "u" and four (e.g. "€" gives %u20AC), as DecodePercentEncoding reads.
+				U.Append(HexMark) : U.Append(If(AscW(C) > &HFF, "u" & Hex(AscW(C)).PadLeft(4, "0"c), Hex(AscW(C)).PadLeft(2, "0"c)))
 			End If
 		Next
 
@@ -690,7 +689,12 @@ Public Class hString
 		While Index <= Input.Length - 1
 
 			' found % escape char
-			If Input(Index) = HexMark AndAlso Index < Input.Length - 2 Then
+			If Input(Index) = HexMark AndAlso Index < Input.Length - 5 AndAlso Input(Index + 1) = "u"c Then
+
+				' "u" and four hex digits give one char, as PercentEncode writes those above &HFF.
+				SB.Append(ChrW(Convert.ToInt32(Input.Substring(Index + 2, 4), 16))) : Index += 6
+
+			ElseIf Input(Index) = HexMark AndAlso Index < Input.Length - 2 Then
 
 				' Each hex pair becomes one char in the range U+0000 to U+00FF. No UTF-8 decoding
 				' is done, so "%C3%A9" yields two chars.
@@ -717,11 +721,12 @@ Public Class hString
 
 		Dim SB As New StringBuilder(Input)
 
-		SB.Replace("&amp;", "&")
 		SB.Replace("&lt;", "<")
 		SB.Replace("&gt;", ">")
 		SB.Replace("&quot;", CStr(Chr(34)))
 		SB.Replace("&apos;", CStr(Chr(39)))
+		' Last, so that "&amp;lt;" gives "&lt;" and is not decoded twice.
+		SB.Replace("&amp;", "&")
 
 		Return SB.ToString
 
@@ -1037,8 +1042,8 @@ Public Class hString
 			If A(X) = B(X) Then CommonChars += 1
 		Next
 
-		' Both strings empty gives 0 / 0 and throws DivideByZeroException. "abc" and "abd" give 2
-		' / 3.
+		' Two empty strings are alike. "abc" and "abd" give 2 / 3.
+		If LongestLength = 0 Then Return 1D
 		Return CDec(CommonChars) / LongestLength
 
 	End Function
@@ -1339,7 +1344,7 @@ Public Class hString
 	Public Shared Function LongestLineLength(Input As String) As Integer
 
 		Dim Longest As Integer = 0
-		For Each Line As String In Input.Split(Chr(13))
+		For Each Line As String In Input.Split({vbCrLf, vbLf, vbCr}, StringSplitOptions.None)
 			If Line.Length > Longest Then Longest = Line.Length
 		Next
 		Return Longest

@@ -87,10 +87,10 @@ Public Class hEnums
         If nm IsNot Nothing Then Return nm
         Dim sb = New StringBuilder(128)
         For Each b As Integer In [Enum].GetValues(EnumType)
-            ' A member whose value is zero always passes this test, and so does a named
-            ' combination whose bits are all set. With A=1, B=2 and AB=3, a field of 7 yields "A B
-            ' AB".
-            If (BitField And b) = b Then
+            ' A member whose value is zero would pass this test and is skipped; a named
+            ' combination whose bits are all set passes. With A=1, B=2 and AB=3, a field of 7
+            ' yields "A B AB".
+            If b <> 0 AndAlso (BitField And b) = b Then
                 sb.Append([Enum].GetName(EnumType, b))
                 sb.Append(" ")
             End If
