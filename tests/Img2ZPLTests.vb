@@ -107,10 +107,10 @@ Public Class Img2ZPLTests
                 Assert.Equal({40, 40, 40, 8}, Check.Skip(6).Select(Function(L) L.Length))
                 Assert.Equal(",", GRF("GRAY").Data)
 
-                ' Rotations 0-3 and a lettered box; a higher threshold, no comment.
+                ' Rotations 0-3 and two boxes of the other columns; a higher threshold, no comment.
                 F.NUD_Threshold.Value = 70
                 F.AddCommentUI.Checked = False
-                For Each Box In {F.CheckBox1, F.CheckBox2, F.CheckBox3, F.CheckBox4, F.CheckBox9}
+                For Each Box In {F.CheckBox1, F.CheckBox2, F.CheckBox3, F.CheckBox4, F.CheckBox8, F.CheckBox9}
                     Box.Checked = True
                 Next
                 CType(GetPrivate(F, "InputFiles"), List(Of String)).Remove(Files(2))
@@ -119,6 +119,7 @@ Public Class Img2ZPLTests
                 Assert.Equal(("~DGLOGO1,16,1,", "3020::::::40,::::::"), (GRF("LOGO1").Header, GRF("LOGO1").Data))
                 Assert.Equal(",01,00!0001", GRF("LOGO2").Data)
                 Assert.Equal(",::::::2040::::::C0", GRF("LOGO3").Data)
+                Assert.Equal(GRF("LOGO3").Data, GRF("LOGO7").Data)
                 Assert.Equal(("~DGLOGOA,8,2,", "8,FF,0080,"), (GRF("LOGOA").Header, GRF("LOGOA").Data))
                 Assert.Equal("!", GRF("GRAY0").Data)
             End Sub)

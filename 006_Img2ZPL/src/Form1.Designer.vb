@@ -174,7 +174,7 @@ Partial Class Form1
         Me.CheckBox8.Name = "CheckBox8"
         Me.CheckBox8.Size = New System.Drawing.Size(32, 17)
         Me.CheckBox8.TabIndex = 10
-        Me.CheckBox8.Tag = "0"
+        Me.CheckBox8.Tag = "3"
         Me.CheckBox8.Text = "7"
         Me.CheckBox8.UseVisualStyleBackColor = True
         '

@@ -450,7 +450,8 @@ Public Class Form1
 							' scale; the default 50 gives 0.5.
 							SaveZPLFile(GRFnameR, GRFPathnameR, BitmapToZPL(BM, Rotation, CSng(Convert.ToDouble(NUD_Threshold.Value) * 0.01), GRFnameR, PathName, My.User.Name))
 
-							TestPrint(GRFnameR, GRFPathnameR, BM.Size)
+							' Rotations 1 and 3 swap width and height.
+							TestPrint(GRFnameR, GRFPathnameR, If(Rotation Mod 2 = 0, BM.Size, New Size(BM.Height, BM.Width)))
 						End If
 
 					Next RotateCB
