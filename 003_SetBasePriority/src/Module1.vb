@@ -215,13 +215,14 @@ Module Module1
                     Console.WriteLine(ex.Message)
                 End Try
 SkipIt:
+                Process.Dispose()
             Next
 
             'Remove old data from List. Two intervals should be enough, but lets make that 10
             Dim i As Integer = 0
             Do While i < ProcessIDs.Count
                 ' With the default 60000 ms, a record expires after 600000 ms, i.e. ten minutes.
-                If ProcessIDs(i).TimeStampUTC < Date.UtcNow - TimeSpan.FromMilliseconds(Interval_ms * 10) Then
+                If ProcessIDs(i).TimeStampUTC < Date.UtcNow - TimeSpan.FromMilliseconds(Interval_ms * 10.0) Then
                     ProcessIDs.RemoveAt(i)
                 Else
                     i += 1
