@@ -25,7 +25,7 @@ Public Class Form1
 
 		'Main window display
 		TB_Results.AppendText("Jane Doe - 2011 - ")
-		TB_Results.AppendText("Release build: 2026-11-06")
+		TB_Results.AppendText(GetBuildInfo)
 		TB_Results.AppendText(ControlChars.NewLine)
 		TB_Results.AppendText("――――――――――――――――――――――――――")
 		TB_Results.AppendText(ControlChars.NewLine)
@@ -147,7 +147,7 @@ Public Class Form1
 		For BitmapX As Integer = BitmapXStart To BitmapXEnd Step BitmapXStep
 			For BitmapY As Integer = BitmapYStart To BitmapYEnd Step BitmapYStep
 				If iPos = 8 Then
-					' When and output byte is completed append it as string<00>....<FF>
+					' When an output byte is completed append it as string<00>....<FF>
 					Sb.Append(Hex(Accumulator).PadLeft(2, "0"c))
 					iPos = 0
 					Accumulator = 0
@@ -233,26 +233,26 @@ Public Class Form1
 		Dim Sb As New StringBuilder(32768)
 
 		' We need the length of a hexdump before starting..
-		Dim HexOutputStringLength As Integer = 0
+		Dim LineCount As Integer = 0
 		' One output line per row for rotations 0 and 2, one per column for 1 and 3.
 		If Rotation = 0 Or Rotation = 2 Then
-			HexOutputStringLength = BM.Height
+			LineCount = BM.Height
 		Else
-			HexOutputStringLength = BM.Width
+			LineCount = BM.Width
 		End If
 
 		' Dump as HEX with line compression
 		Dim CurrentLine As String = ""
 		Dim LastLine As String = ""
 
-		Dim File_BytesPrLine As Integer = 0
+		Dim TotalHexChars As Integer = 0
 
-		For HexOutputString As Integer = 0 To HexOutputStringLength - 1
-			CurrentLine = OneImageLineAsHex(BM, HexOutputString, Rotation, Threshold)
+		For LineNumber As Integer = 0 To LineCount - 1
+			CurrentLine = OneImageLineAsHex(BM, LineNumber, Rotation, Threshold)
 
 			' Counts raw hex chars before compression, because ~DG needs the uncompressed byte
 			' total.
-			File_BytesPrLine += CurrentLine.Length
+			TotalHexChars += CurrentLine.Length
 			Sb.Append(OptimizeLine(CurrentLine, LastLine))
 
 			' Keep the raw line, not the compressed one, so the next ":" test compares pixel data.
@@ -279,7 +279,7 @@ Public Class Form1
 		' Header is "~DGname,total bytes,bytes per row,". Lengths are always even, so the
 		' divisions print whole numbers. A 100x50 image at rotation 0 gives 50 lines of 26 chars:
 		' 1300/2 = 650 total and 13 per row.
-		Sb.Insert(0, "~DG" & GRFname & "," & (File_BytesPrLine / 2).ToString & "," & (CurrentLine.Length / 2).ToString & "," & ControlChars.CrLf)
+		Sb.Insert(0, "~DG" & GRFname & "," & (TotalHexChars / 2).ToString & "," & (CurrentLine.Length / 2).ToString & "," & ControlChars.CrLf)
 
 
 		' Inserted at 0 after the ~DG header, so these lines come first. ^FX is a ZPL comment, and
@@ -301,7 +301,7 @@ Public Class Form1
 
 		Dim Sb As New Text.StringBuilder(StringToClean.Length)
 		For Each c As Char In StringToClean
-			If CStr(c) <> "~" And CStr(c) <> "^" Then Sb.Append(c)
+			If c <> "~"c And c <> "^"c Then Sb.Append(c)
 		Next
 		Return Sb.ToString
 	End Function
@@ -479,8 +479,8 @@ Public Class Form1
 	'--------------------------------------------------------------------------------------
 	Private Sub SaveZPLFile(ByVal GRFName As String, ByVal GRFPathname As String, ByVal Content As String)
 		Try
-			Using Of1 As New StreamWriter(GRFPathname, False, New System.Text.ASCIIEncoding)
-				Of1.Write(Content)
+			Using GRFWriter As New StreamWriter(GRFPathname, False, New System.Text.ASCIIEncoding)
+				GRFWriter.Write(Content)
 			End Using
 		Catch ex As Exception
 			ConversionWarning = True
@@ -495,43 +495,43 @@ Public Class Form1
 		Try
 			' TrimEnd then "\" avoids a doubled separator. The delete clears a file left by an
 			' earlier failed run, and File.Delete does not throw when the file is absent.
-			Dim TempFile As String = My.Computer.FileSystem.SpecialDirectories.Temp.TrimEnd(CType("\", Char)) & "\" & GRFName & ".zpl"
+			Dim TempFile As String = My.Computer.FileSystem.SpecialDirectories.Temp.TrimEnd("\"c) & "\" & GRFName & ".zpl"
 			File.Delete(TempFile)
 
 			'---------------------------------
 			' Save outfile
 			'---------------------------------
-			Using Of2 As New StreamWriter(TempFile, False, Encoding.ASCII)
+			Using LabelWriter As New StreamWriter(TempFile, False, Encoding.ASCII)
 				' ^XA and ^XZ wrap the ~DG download and the placement into one label.
-				Of2.WriteLine("^XA")
-				Of2.WriteLine()
-				Using Of1 As New StreamReader(GRFPathname, Encoding.ASCII)
-					Of2.WriteLine(Of1.ReadToEnd)
+				LabelWriter.WriteLine("^XA")
+				LabelWriter.WriteLine()
+				Using GRFReader As New StreamReader(GRFPathname, Encoding.ASCII)
+					LabelWriter.WriteLine(GRFReader.ReadToEnd)
 				End Using
 
-				Of2.WriteLine()
+				LabelWriter.WriteLine()
 				If CB_CropMark.Checked = True Then
-					Of2.Write("^FO0,0^GB")
+					LabelWriter.Write("^FO0,0^GB")
 					' The box is 16 dots larger than the image on each side, so a 100x50 image
 					' gets a 132x82 box of thickness 2, with the image placed at 16,16.
-					Of2.Write(BMSize.Width + (16 * 2))
-					Of2.Write(",")
-					Of2.Write(BMSize.Height + (16 * 2))
-					Of2.WriteLine(",2,B,1^FS")
+					LabelWriter.Write(BMSize.Width + (16 * 2))
+					LabelWriter.Write(",")
+					LabelWriter.Write(BMSize.Height + (16 * 2))
+					LabelWriter.WriteLine(",2,B,1^FS")
 
-					Of2.Write("^FO16,16^IM")
-					Of2.Write(GRFName)
-					Of2.WriteLine("^FS")
+					LabelWriter.Write("^FO16,16^IM")
+					LabelWriter.Write(GRFName)
+					LabelWriter.WriteLine("^FS")
 				Else
-					Of2.Write("^FO0,0^IM")
-					Of2.Write(GRFName)
-					Of2.WriteLine("^FS")
+					LabelWriter.Write("^FO0,0^IM")
+					LabelWriter.Write(GRFName)
+					LabelWriter.WriteLine("^FS")
 				End If
 
 				' ^ID deletes the stored graphic from printer memory after the label.
-				Of2.Write("^ID")
-				Of2.WriteLine(GRFName)
-				Of2.WriteLine("^XZ")
+				LabelWriter.Write("^ID")
+				LabelWriter.WriteLine(GRFName)
+				LabelWriter.WriteLine("^XZ")
 			End Using
 			'---------------------------------
 
@@ -558,8 +558,8 @@ Public Class Form1
 
 			If CB_VerifyToClip.Checked = True Then
 				TB_Results.AppendText("Verify print to clipboard." & ControlChars.NewLine)
-				Using Of1 As New StreamReader(TempFile, Encoding.ASCII)
-					System.Windows.Forms.Clipboard.SetText(Of1.ReadToEnd, System.Windows.Forms.TextDataFormat.Text)
+				Using LabelReader As New StreamReader(TempFile, Encoding.ASCII)
+					System.Windows.Forms.Clipboard.SetText(LabelReader.ReadToEnd, System.Windows.Forms.TextDataFormat.Text)
 				End Using
 			End If
 
@@ -574,7 +574,7 @@ Public Class Form1
 	Private Property InputFolder() As String
 		Get
 			If My.Settings.InputFolder.Length = 0 Then
-				Return My.Computer.FileSystem.SpecialDirectories.Desktop.TrimEnd(CType("\", Char)) & "\"
+				Return My.Computer.FileSystem.SpecialDirectories.Desktop.TrimEnd("\"c) & "\"
 			Else
 				Return My.Settings.InputFolder
 			End If
@@ -608,7 +608,7 @@ Public Class Form1
 		'-------------------------
 
 		'---------------------------------------------------------
-		' Selcommand output
+		' Selected files output
 		'---------------------------------------------------------
 		If InputFiles.Count > 0 Then
 			TB_Results.AppendText("Input files:" & ControlChars.CrLf)
@@ -625,7 +625,7 @@ Public Class Form1
 		Get
 			' An empty setting falls back to the Desktop, also with a trailing "\".
 			If My.Settings.OutputFolder.Length = 0 Then
-				Return My.Computer.FileSystem.SpecialDirectories.Desktop.TrimEnd(CType("\", Char)) & "\"
+				Return My.Computer.FileSystem.SpecialDirectories.Desktop.TrimEnd("\"c) & "\"
 			Else
 				Return My.Settings.OutputFolder
 			End If
@@ -644,7 +644,7 @@ Public Class Form1
 
 		If FBD.ShowDialog = DialogResult.OK Then
 			' Stored with exactly one trailing "\", which the .GRF path concatenation relies on.
-			OutputFolder = FBD.SelectedPath.TrimEnd(CType("\", Char)) & "\"
+			OutputFolder = FBD.SelectedPath.TrimEnd("\"c) & "\"
 			TB_Results.AppendText("New output folder: " & OutputFolder & ControlChars.NewLine)
 		Else
 			TB_Results.AppendText("No change to output folder: " & OutputFolder & ControlChars.NewLine)
