@@ -79,11 +79,11 @@ Module Module1
             If argument.StartsWith("ProcessName:", StringComparison.CurrentCultureIgnoreCase) Then
                 ' Empty pieces are dropped, so exactly "ProcessName", name and priority must
                 ' remain. "ProcessName::Idle" leaves two pieces and is rejected.
-                Dim GotIt As String() = argument.Split(":".ToCharArray, StringSplitOptions.RemoveEmptyEntries)
-                If GotIt.Length = 3 Then
+                Dim Parts As String() = argument.Split(":".ToCharArray, StringSplitOptions.RemoveEmptyEntries)
+                If Parts.Length = 3 Then
                     Dim ProcessH = New ProcessH
                     ' Lowercased because Work compares against ProcessName.ToLower.
-                    ProcessH.Name = GotIt(1).ToLower
+                    ProcessH.Name = Parts(1).ToLower
                     ' ProcessName carries no extension, so ".exe" is stripped to let it match.
                     If ProcessH.Name.EndsWith(".exe") Then ProcessH.Name = ProcessH.Name.Substring(0, ProcessH.Name.Length - 4)
                     If ProcessH.Name.StartsWith("*") Then
@@ -93,7 +93,7 @@ Module Module1
                     End If
                     Try
                         ' Priority names match case-insensitively, e.g. "idLe".
-                        ProcessH.Priority = [Enum].Parse(GetType(ProcessPriorityClass), GotIt(2), True)
+                        ProcessH.Priority = [Enum].Parse(GetType(ProcessPriorityClass), Parts(2), True)
                     Catch ex As Exception
                         Bye(ExitCodeEnum.ErrorPriority, argument)
                     End Try
@@ -165,10 +165,10 @@ Module Module1
         Console.WriteLine("    https://learn.microsoft.com/en-us/dotnet/api/system.diagnostics.processpriorityclass")
         Console.WriteLine()
         Console.WriteLine("    Possible exitcodes:")
-        Dim Retur As Integer = 0
+        Dim Code As Integer = 0
         For Each item In [Enum].GetNames(GetType(ExitCodeEnum))
-            Console.WriteLine(Retur.ToString & " " & item)
-            Retur += 1
+            Console.WriteLine(Code.ToString & " " & item)
+            Code += 1
         Next
         Console.WriteLine()
     End Sub
@@ -231,9 +231,9 @@ SkipIt:
 
             ' Static keeps its value across loop rounds, so this block runs only after the first
             ' pass.
-            Static Dummy As Boolean = True
-            If Dummy Then
-                Dummy = False
+            Static FirstRound As Boolean = True
+            If FirstRound Then
+                FirstRound = False
                 SetMyPriority(False)
                 Console.WriteLine("First run finished.")
             End If
