@@ -805,13 +805,13 @@ Public Class hString
 			Static Splitter As Char() = {"-"c}
 			' Because empty entries are removed, any element that does not split into exactly two
 			' non-empty parts goes to the "Range error" branch.
-			Dim AA As String() = StringElm.Split(Splitter, StringSplitOptions.RemoveEmptyEntries)
+			Dim Bounds As String() = StringElm.Split(Splitter, StringSplitOptions.RemoveEmptyEntries)
 
-			If AA.Length = 2 Then
+			If Bounds.Length = 2 Then
 				Try
 					Dim Interval As New IntervalClass
-					Interval.Start = ValueDecimal(AA(0).Trim, Invert)
-					Interval.End = ValueDecimal(AA(1).Trim, Invert)
+					Interval.Start = ValueDecimal(Bounds(0).Trim, Invert)
+					Interval.End = ValueDecimal(Bounds(1).Trim, Invert)
 					List.Add(Interval)
 				Catch ex As Exception
 					' Any failure while parsing a bound, including a FormatException from
@@ -1231,12 +1231,12 @@ Public Class hString
 
 		If Result.Count > 1 Then
 
-			Dim swapped As Boolean
+			Dim Sorted As Boolean
 
 			' Bubble sort: passes repeat until a pass makes no swap. It only swaps when the
 			' comparison is above 0, so equal keys keep their order.
 			Do
-				swapped = True
+				Sorted = True
 
 				For i As Integer = 0 To Result.Count - 2
 
@@ -1246,17 +1246,17 @@ Public Class hString
 					' Both lines are split again on every comparison. A line with fewer than
 					' Column + 1 tab-separated fields, including an empty line kept with
 					' SkipEmptyLines False when Column > 0, throws IndexOutOfRangeException.
-					If String.Compare(x1.Split(New String() {Chr(9)}, StringSplitOptions.None)(Column), x2.Split(New String() {Chr(9)}, StringSplitOptions.None)(Column), StringComparison) > 0 Then
+					If String.Compare(x1.Split(New String() {vbTab}, StringSplitOptions.None)(Column), x2.Split(New String() {vbTab}, StringSplitOptions.None)(Column), StringComparison) > 0 Then
 						'swap
 						Result(i) = x2
 						Result(i + 1) = x1
 						'remember we had to swap
-						swapped = False
+						Sorted = False
 					End If
 
 				Next
 
-			Loop Until swapped
+			Loop Until Sorted
 
 		End If
 
@@ -1563,8 +1563,8 @@ Public Class hString
 		Public Const Omega As String = "Ω"
 
 		' Special chars
-		Public Const StartTX As Char = CChar(ChrW(&H2))
-		Public Const EndTX As Char = CChar(ChrW(&H3))
+		Public Const StartTX As Char = ChrW(&H2)
+		Public Const EndTX As Char = ChrW(&H3)
 		Public Const FileSep As Char = ChrW(&H1C)
 		Public Const RecSep As Char = ChrW(&H1E)
 		Public Const GroupSep As Char = ChrW(&H1D)
