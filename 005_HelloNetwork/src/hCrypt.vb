@@ -22,30 +22,26 @@ Public Class hCrypt
     Public Shared Function GetLargestKey() As Integer
         Dim Result = 0
         Using a As SymmetricAlgorithm = Cipher()
-            For Each _k As KeySizes In a.LegalKeySizes
-                If _k.MaxSize > Result Then Result = _k.MaxSize
+            For Each Sizes As KeySizes In a.LegalKeySizes
+                If Sizes.MaxSize > Result Then Result = Sizes.MaxSize
             Next
         End Using
         Return Result
     End Function
 
-    ''' <summary>
-    ''' The stream names are reversed: encrypted holds the UTF-8 plaintext and clear receives the IV
-    ''' and ciphertext, matching the output-then-input order of Encrypt.
-    ''' </summary>
     Public Shared Function EncryptStringToBase64(ByVal Input As String, PW As String, Salt As String, Iterations As Integer) As String
-        Using clear As MemoryStream = New MemoryStream(512)
-            Using encrypted As MemoryStream = New MemoryStream()
-                Using SR As StreamWriter = New StreamWriter(encrypted)
+        Using encrypted As MemoryStream = New MemoryStream(512)
+            Using clear As MemoryStream = New MemoryStream()
+                Using SR As StreamWriter = New StreamWriter(clear)
                     SR.Write(Input)
                     SR.Flush()
                     ' Rewind so Encrypt reads the text from its start.
-                    encrypted.Position = 0
-                    Encrypt(PW, Salt, Iterations, CType(clear, Stream), CType(encrypted, Stream))
+                    clear.Position = 0
+                    Encrypt(PW, Salt, Iterations, CType(encrypted, Stream), CType(clear, Stream))
                     ' Base64 breaks lines every 76 characters, and FromBase64String skips those
                     ' breaks. For example, 5 characters of input give 16 IV bytes plus 16 padded
                     ' bytes, which is 32 bytes or 44 Base64 characters.
-                    Return ByteToBase64(clear.ToArray)
+                    Return ByteToBase64(encrypted.ToArray)
                 End Using
             End Using
         End Using
@@ -234,7 +230,7 @@ Public Class hCrypt
             For Each B As Byte In SHA512.ComputeHash(MS)
                 ' Hex gives uppercase digits with no leading zero, so padding to two characters
                 ' turns the 64 hash bytes into exactly 128 hex digits.
-                Builder.Append(CStr(Hex(B)).PadLeft(2, "0"c))
+                Builder.Append(Hex(B).PadLeft(2, "0"c))
             Next
             Return Builder.ToString
         End Using
@@ -246,7 +242,7 @@ Public Class hCrypt
         ' Encoding.Unicode is UTF-16 little-endian, two bytes per character here, so results match
         ' only hashes computed over the same encoding.
         For Each B As Byte In SHA512.ComputeHash(Encoding.Unicode.GetBytes(Input))
-            Builder.Append(CStr(Hex(B)).PadLeft(2, "0"c))
+            Builder.Append(Hex(B).PadLeft(2, "0"c))
         Next
         Return Builder.ToString
     End Function
@@ -272,7 +268,7 @@ Public Class hCrypt
     ''' </summary>
     Private Shared Function ROT(Input As String, Source As String, Destination As String) As String
         Dim Builder = New Text.StringBuilder(Input.Length)
-        For Each c In CStr(Input)
+        For Each c In Input
             Dim I = Source.IndexOf(c)
             If I = -1 Then
                 Builder.Append(c)
