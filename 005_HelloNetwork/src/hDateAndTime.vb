@@ -267,7 +267,7 @@ Public Class hDateAndTime
 
         Private hLastDate As New DateTime
         ''' <summary>
-        ''' Gets or sets homes running today.
+        ''' Gets or sets whether it has run today.
         ''' If setting to FALSE then no need to pass a parameter.
         ''' </summary>
         <Browsable(False)>
