@@ -14,8 +14,8 @@ Public Class Form1
         Settings = SettingsClass.LoadSettings
 
         ' A temporary browser is created only to log its version.
-        Using bRowser As New WebBrowser
-            Log("Browser: " & bRowser.Version.ToString)
+        Using Browser As New WebBrowser
+            Log("Browser: " & Browser.Version.ToString)
         End Using
 
         ' Save a DemoSettings.xml every time.
@@ -78,17 +78,17 @@ Public Class Form1
             p.TabPage = tb
 
             ' Create Browser and add to TabPage.
-            Dim bR = New WebBrowser
-            tb.Controls.Add(bR)
-            p.Browser = bR
-            bR.Dock = DockStyle.Fill
+            Dim Browser = New WebBrowser
+            tb.Controls.Add(Browser)
+            p.Browser = Browser
+            Browser.Dock = DockStyle.Fill
 
             ' Suppress script errors.
-            bR.ScriptErrorsSuppressed = True
+            Browser.ScriptErrorsSuppressed = True
 
             ' Set URL into Browser.
             Try
-                bR.Url = New Uri(p.URL)
+                Browser.Url = New Uri(p.URL)
             Catch ex As Exception
                 ' Invalid URL, never refresh.
                 tb.Text = "INVALID: " & p.URL

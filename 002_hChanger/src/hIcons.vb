@@ -20,7 +20,7 @@ Public Class hIcons
 
 #Region "Private Properties"
 
-    Private Shared ai As Icon
+    Private Shared ApplicationIcon As Icon
     Private Shared ReadOnly ExeIconList As New List(Of ExeIconClass)
 
 #End Region
@@ -77,24 +77,24 @@ Public Class hIcons
         End Try
     End Function
     Public Shared Function GetDefault(Width As Integer, Height As Integer) As Bitmap
-        Dim nIm As Bitmap = New Bitmap(Width, Height)
-        Using gr As Graphics = Graphics.FromImage(nIm), Fnt As New Font("Comic", 9, FontStyle.Bold)
+        Dim Placeholder As Bitmap = New Bitmap(Width, Height)
+        Using gr As Graphics = Graphics.FromImage(Placeholder), Fnt As New Font("Comic", 9, FontStyle.Bold)
             gr.Clear(Color.Blue)
-            gr.DrawString("?", Fnt, Brushes.White, New RectangleF(0, 0, nIm.Width, nIm.Height))
-            Return nIm
+            gr.DrawString("?", Fnt, Brushes.White, New RectangleF(0, 0, Placeholder.Width, Placeholder.Height))
+            Return Placeholder
         End Using
     End Function
     Public Shared Function GetApplicationIcon(OnFail As Icon) As Icon
         ' The first result is kept for all later calls, including OnFail, so later OnFail
         ' arguments are ignored.
-        If ai Is Nothing Then
+        If ApplicationIcon Is Nothing Then
             Try
-                ai = Icon.ExtractAssociatedIcon(Reflection.Assembly.GetEntryAssembly.Location)
+                ApplicationIcon = Icon.ExtractAssociatedIcon(Reflection.Assembly.GetEntryAssembly.Location)
             Catch ex As Exception
-                ai = OnFail
+                ApplicationIcon = OnFail
             End Try
         End If
-        Return ai
+        Return ApplicationIcon
     End Function
 
 #End Region
