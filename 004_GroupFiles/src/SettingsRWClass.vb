@@ -280,15 +280,15 @@ Public Class SettingsRWClass
         ' PropertyValue as Nothing.
         SplitInTwo(PropertyNameAndValue, ":", PropertyName, PropertyValue)
 
-        Dim SingleFI As PropertyInfo = Settings.GetType.GetProperty(PropertyName, GetBindingFlags())
+        Dim SinglePI As PropertyInfo = Settings.GetType.GetProperty(PropertyName, GetBindingFlags())
 
         ' Unknown names go to AddToList, which throws ArgumentException when no matching Add
         ' method exists.
-        If SingleFI Is Nothing Then
+        If SinglePI Is Nothing Then
             ' It is not a single variable, so it is a list.
             AddToList(Settings, PropertyName, PropertyValue)
             Exit Sub
-        ElseIf IsListOrArray(SingleFI.PropertyType) Then
+        ElseIf IsListOrArray(SinglePI.PropertyType) Then
             AddToList(Settings, PropertyName, PropertyValue)
             Exit Sub
         End If
@@ -296,15 +296,15 @@ Public Class SettingsRWClass
         ' Only Boolean properties accept a bare name. A bare name of any other type falls through
         ' and sets Nothing.
         If PropertyValue Is Nothing AndAlso
-           SingleFI.PropertyType Is GetType(Boolean) Then
+           SinglePI.PropertyType Is GetType(Boolean) Then
             'boolean is here assumed to be true if simply occuring in settings.
-            SingleFI.SetValue(Settings, True)
+            SinglePI.SetValue(Settings, True)
             Exit Sub
         End If
 
         ' The value is passed as a String with no conversion, so only properties that accept a
         ' String take it.
-        SingleFI.SetValue(Settings, PropertyValue)
+        SinglePI.SetValue(Settings, PropertyValue)
 
     End Sub
 
