@@ -301,7 +301,7 @@ Public Class IISLogViewTests
                 ' Clear only the unresolved ones, then all.
                 Messages.Clear()
                 Answers.Enqueue(DialogResult.Yes) : Answers.Enqueue(DialogResult.Yes)
-                F.CLearDNSUI.PerformClick()
+                F.ClearDNSUI.PerformClick()
                 Assert.Equal("1", F.DNSCountUI.Text)
                 Assert.Equal({Net.IPAddress.Parse("127.0.0.1")}, DNSCache.Keys)
                 F.Close()
@@ -313,7 +313,7 @@ Public Class IISLogViewTests
                 Dim F = Start(Saved)
                 Assert.Contains("DNSCache has 1 entries loaded.", F.StatusUI.Text)
                 Answers.Enqueue(DialogResult.Yes) : Answers.Enqueue(DialogResult.No)
-                F.CLearDNSUI.PerformClick()
+                F.ClearDNSUI.PerformClick()
                 Assert.Equal("0", F.DNSCountUI.Text)
                 Assert.Equal({"Clearing cache will slow down next runs.: Really?", "IISLogView: Only clear unresolved?"}, Messages)
             End Sub)

@@ -35,7 +35,7 @@ Partial Class Form1
 		Me.ResolveClientNotUI = New System.Windows.Forms.RadioButton()
 		Me.DNSCountUI = New System.Windows.Forms.Label()
 		Me.ViewDNSUI = New System.Windows.Forms.Button()
-		Me.CLearDNSUI = New System.Windows.Forms.Button()
+		Me.ClearDNSUI = New System.Windows.Forms.Button()
 		Me.ReFilterUI = New System.Windows.Forms.Button()
 		Me.ToClipUI = New System.Windows.Forms.Button()
 		Me.ToFileUI = New System.Windows.Forms.Button()
@@ -61,7 +61,7 @@ Partial Class Form1
 		Me.FlowLayoutPanel1.Controls.Add(Me.ResolveClientNotUI)
 		Me.FlowLayoutPanel1.Controls.Add(Me.DNSCountUI)
 		Me.FlowLayoutPanel1.Controls.Add(Me.ViewDNSUI)
-		Me.FlowLayoutPanel1.Controls.Add(Me.CLearDNSUI)
+		Me.FlowLayoutPanel1.Controls.Add(Me.ClearDNSUI)
 		Me.FlowLayoutPanel1.Controls.Add(Me.ReFilterUI)
 		Me.FlowLayoutPanel1.Controls.Add(Me.ToClipUI)
 		Me.FlowLayoutPanel1.Controls.Add(Me.ToFileUI)
@@ -210,17 +210,17 @@ Partial Class Form1
 		Me.ViewDNSUI.Text = "View DNS."
 		Me.ViewDNSUI.UseVisualStyleBackColor = True
 		'
-		'CLearDNSUI
+		'ClearDNSUI
 		'
-		Me.CLearDNSUI.Anchor = System.Windows.Forms.AnchorStyles.Left
-		Me.CLearDNSUI.AutoSize = True
-		Me.CLearDNSUI.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
-		Me.CLearDNSUI.Location = New System.Drawing.Point(78, 81)
-		Me.CLearDNSUI.Name = "CLearDNSUI"
-		Me.CLearDNSUI.Size = New System.Drawing.Size(70, 23)
-		Me.CLearDNSUI.TabIndex = 12
-		Me.CLearDNSUI.Text = "Clear DNS."
-		Me.CLearDNSUI.UseVisualStyleBackColor = True
+		Me.ClearDNSUI.Anchor = System.Windows.Forms.AnchorStyles.Left
+		Me.ClearDNSUI.AutoSize = True
+		Me.ClearDNSUI.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
+		Me.ClearDNSUI.Location = New System.Drawing.Point(78, 81)
+		Me.ClearDNSUI.Name = "ClearDNSUI"
+		Me.ClearDNSUI.Size = New System.Drawing.Size(70, 23)
+		Me.ClearDNSUI.TabIndex = 12
+		Me.ClearDNSUI.Text = "Clear DNS."
+		Me.ClearDNSUI.UseVisualStyleBackColor = True
 		'
 		'ReFilterUI
 		'
@@ -354,7 +354,7 @@ Partial Class Form1
 	Friend WithEvents ResolveClientUI As RadioButton
 	Friend WithEvents ResolveClientNotUI As RadioButton
 	Friend WithEvents StopUI As Button
-	Friend WithEvents CLearDNSUI As Button
+	Friend WithEvents ClearDNSUI As Button
 	Friend WithEvents ViewDNSUI As Button
 	Friend WithEvents ToggleViewsUI As Button
 	Friend WithEvents IISApacheUI As CheckBox

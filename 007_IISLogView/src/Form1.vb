@@ -152,7 +152,7 @@ Public Class Form1
 				Nothing)
 
 		hForms.SetToolTip(
-				CLearDNSUI,
+				ClearDNSUI,
 				"Clears current and saved DNS cache.",
 				"",
 				ToolTipIcon.Warning,
@@ -668,7 +668,7 @@ Public Class Form1
 	''' <summary>
 	''' Only the in-memory cache changes here; the saved copy is replaced when the form closes.
 	''' </summary>
-	Private Sub CLearDNSUI_Click(sender As Object, e As EventArgs) Handles CLearDNSUI.Click
+	Private Sub ClearDNSUI_Click(sender As Object, e As EventArgs) Handles ClearDNSUI.Click
 		If MsgBox($"Really?", MsgBoxStyle.YesNo, $"Clearing cache will slow down next runs.") = MsgBoxResult.Yes Then
 			If MsgBox($"Only clear unresolved?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
 				Dim LeaveResolved As New Dictionary(Of IPAddress, String)
@@ -732,7 +732,7 @@ Public Class Form1
 	End Function
 
 	Private Class HTTPStatusClass
-		Public CodeMain As Integer = 0 ' According to RFS 2068.
+		Public CodeMain As Integer = 0 ' According to RFC 2068.
 		Public CodeIIS As Integer = 0 ' According to IIS Microsoft.
 		Public Message As String = String.Empty ' At least one of them.
 		Public Explanation As String = String.Empty ' Most of the times.
